@@ -42,6 +42,10 @@ namespace LogHelper
         /// Mostly useful for debugging.
         /// </summary>
         Verbose = 4,
+        /// <summary>
+        /// Detailed tracing, at the level of Verbose
+        /// </summary>
+        Debug = Verbose,
     }
 
     /// <summary>
