@@ -48,7 +48,7 @@ Public Class frmActivation
         ActivationManager.Instance.ActivationInfo.Fax = txtboxFax.Text.Trim
         ActivationManager.Instance.ActivationInfo.Email = txtboxEmail.Text.Trim
         If Not String.IsNullOrEmpty(txtboxSerial.Text) Then
-            ActivationManager.Instance.ActivationInfo.key = Util.EncryptData(txtboxSerial.Text.Trim(), "Xsd(--Ab)Z")
+            ActivationManager.Instance.ActivationInfo.key = Util.EncryptData(txtboxSerial.Text.Trim(), "YOUR_ENCRYPTION_KEY")
         End If
         ActivationManager.Instance.SaveToFile()
 

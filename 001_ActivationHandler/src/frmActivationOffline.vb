@@ -47,7 +47,7 @@ Public Class frmActivationOffline
 
         If Not String.IsNullOrEmpty(txtboxSerial.Text) Then
             ' A blank serial leaves any previously stored key unchanged.
-            ActivationManager.Instance.ActivationInfo.key = Util.EncryptData(txtboxSerial.Text.Trim(), "ENCRYPTION_KEY_PLACEHOLDER")
+            ActivationManager.Instance.ActivationInfo.key = Util.EncryptData(txtboxSerial.Text.Trim(), "YOUR_ENCRYPTION_KEY")
         End If
 
         'SHOW DIALOG MESSAGE

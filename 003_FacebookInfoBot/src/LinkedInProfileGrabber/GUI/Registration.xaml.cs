@@ -72,7 +72,7 @@ namespace LinkedInProfileGrabber.GUI
                 if (!string.IsNullOrEmpty(txtSerial.Text.Trim()))
                 {
                     // The serial is stored only in encrypted form, never as typed.
-                    ActivationHandler.ActivationManager.Instance.ActivationInfo.key = ActivationHandler.Util.EncryptData(txtSerial.Text.Trim(), "<ENCRYPTION-KEY>");
+                    ActivationHandler.ActivationManager.Instance.ActivationInfo.key = ActivationHandler.Util.EncryptData(txtSerial.Text.Trim(), "YOUR_ENCRYPTION_KEY");
                 }
 
                 try
