@@ -129,14 +129,14 @@ namespace FacebookInfoBot.GUI
                 sb.AppendLine("<html>");
                 // The logo path and Version are inserted without encoding, unlike the
                 // user-supplied fields.
-                sb.AppendLine(Settings.Default.Header.
+                sb.AppendLine(Properties.Settings.Default.Header.
                                     Replace("@logo", imagepath).
                                     Replace("@ProfileName", Encode(loggedInUser.Name + "( Search URL/ID : " + caseData.SearchURL + ")")).
                                     Replace("@Examiner", Encode(caseData.Examiner)).Replace("@Version", Version));
 
                 // case details.
                 AddLog("Report generation - Adding case details.");
-                sb.AppendLine(Settings.Default.CaseDetails.
+                sb.AppendLine(Properties.Settings.Default.CaseDetails.
                                     Replace("@CaseNumber", Encode(caseData.CaseNumber)).
                                     Replace("@EvidenceNumber", Encode(caseData.EvidenceNumber)).
                                     Replace("@UniqueDescription", Encode(caseData.UniqueDescription)).
@@ -154,7 +154,7 @@ namespace FacebookInfoBot.GUI
                     var profileImage = string.IsNullOrEmpty(loggedInUser.Picture) ? string.Empty : loggedInUser.Picture;
                     // A null Location gives an empty string rather than an exception.
                     var location = loggedInUser.Location == null ? string.Empty : loggedInUser.Location.Name;
-                    sb.AppendLine(Settings.Default.ProfileDetails.
+                    sb.AppendLine(Properties.Settings.Default.ProfileDetails.
                                         Replace("@ProfileImage", Encode(GetImage(profileImage,_NotAvailable))).
                                         Replace("@Location", Encode(location)).
                                         Replace("@Email", Encode(loggedInUser.Email)).
@@ -244,7 +244,7 @@ namespace FacebookInfoBot.GUI
                         }
                         // The check-ins string is inserted raw because it is already HTML whose
                         // cells were encoded one by one.
-                        sb.AppendLine(Settings.Default.FriendDetails.
+                        sb.AppendLine(Properties.Settings.Default.FriendDetails.
                                             Replace("@ProfileImage",Encode(GetImage(user.User.Picture,_NotAvailable))).
                                             Replace("@Name",Encode(user.User.Name)).Replace("@ID",Encode(user.User.ID)).Replace("@UserName",Encode(user.User.Username)).
                                             Replace("@ProfileURL",Encode(user.User.Link)).Replace("@Relationship",Encode(user.User.RelationshipStatus)).Replace("@Location",Encode(location)).
@@ -261,7 +261,7 @@ namespace FacebookInfoBot.GUI
                     sb.AppendLine(" <h style=\"font-family:Verdana;font-size:11px;font-weight:bold\">Groups</h></br> <table border='1'>");
                     foreach (Group g in allGroups)
                     {
-                       sb.AppendLine(Settings.Default.GroupDetails.
+                       sb.AppendLine(Properties.Settings.Default.GroupDetails.
                                             Replace("@CoverPicture",Encode(GetImage(g.CoverImageString,_NotAvailable))).
                                             Replace("@Picture", Encode(GetImage(g.PictureString, _NotAvailable))).
                                             Replace("@ID",Encode(g.ID)).
@@ -279,14 +279,14 @@ namespace FacebookInfoBot.GUI
                     // Screen Images
                     AddLog("Report generation - Adding Screen Images.");
                     // Any capture that is missing on disk is shown as the not-available image.
-                    sb.AppendLine(Settings.Default.ScreenDetails.
+                    sb.AppendLine(Properties.Settings.Default.ScreenDetails.
                                         Replace("@Image1", Encode(GetImage(loggedInUser.PublicCpturePath, _NotAvailable))).
                                         Replace("@Image2", Encode(GetImage(loggedInUser.PrivateCapturePath, _NotAvailable))).
                                         Replace("@Image3", Encode(GetImage(loggedInUser.ProfileCpturePath, _NotAvailable))));
                 }
 
                 // footer
-                sb.AppendLine(Settings.Default.Footer.Replace("@Version", Version));
+                sb.AppendLine(Properties.Settings.Default.Footer.Replace("@Version", Version));
                 sb.AppendLine("</html>");
 
                 // write in file

@@ -292,5 +292,47 @@ INTRODUCTION <p>
                 this["ScreenDetails"] = value;
             }
         }
+
+        /// <summary>
+        /// Where the sign-in dialog is; point it at this machine to use the stand-in.
+        /// </summary>
+        [global::System.Configuration.UserScopedSettingAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("https://www.facebook.com")]
+        public string LoginHost {
+            get {
+                return ((string)(this["LoginHost"]));
+            }
+            set {
+                this["LoginHost"] = value;
+            }
+        }
+        
+        /// <summary>
+        /// Where the Graph API is; point it at this machine to use the stand-in.
+        /// </summary>
+        [global::System.Configuration.UserScopedSettingAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("https://graph.facebook.com")]
+        public string GraphHost {
+            get {
+                return ((string)(this["GraphHost"]));
+            }
+            set {
+                this["GraphHost"] = value;
+            }
+        }
+        
+        /// <summary>
+        /// The Facebook application ID the sign-in dialog is opened for.
+        /// </summary>
+        [global::System.Configuration.UserScopedSettingAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("")]
+        public string AppId {
+            get {
+                return ((string)(this["AppId"]));
+            }
+            set {
+                this["AppId"] = value;
+            }
+        }
     }
 }
