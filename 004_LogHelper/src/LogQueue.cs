@@ -88,10 +88,16 @@ namespace LogHelper
             // unboxes it; for string it is a reference conversion.
             object returnValue = null;
             Monitor.Enter(m_LogQueue);
-            // Queue<T>.Dequeue throws InvalidOperationException on an empty queue. When that
-            // happens, Monitor.Exit below is skipped and the inner lock stays held.
-            returnValue = m_LogQueue.Dequeue();
-            Monitor.Exit(m_LogQueue);
+            // Queue<T>.Dequeue throws InvalidOperationException on an empty queue; the finally
+            // still releases the inner lock.
+            try
+            {
+                returnValue = m_LogQueue.Dequeue();
+            }
+            finally
+            {
+                Monitor.Exit(m_LogQueue);
+            }
 
             return (T)returnValue;
         }

@@ -301,6 +301,8 @@ namespace LogHelper
                 // first check.
                 m_LogingStarted = true;
                 m_LogLocation = logLocation;
+                // A null or empty location falls back to the exe directory, as LogLocation says.
+                m_LogLocation = LogLocation;
                 m_LogFileName = logFileName;
                 m_LogBackupFileName = logBackupFileName;
                 m_FileSize = fileSize;
@@ -310,7 +312,8 @@ namespace LogHelper
                 Directory.CreateDirectory(Path.Combine(m_LogLocation, m_BackUpLogsLocation));
 
                 //Instantiate the LogWriter thread
-                logWriterThread = new Thread(new ThreadStart(WriteLog));
+                // A background thread, so that a process that never calls Stop can still end.
+                logWriterThread = new Thread(new ThreadStart(WriteLog)) { IsBackground = true };
                 // Calling Start a second time starts another writer thread and replaces the stored
                 // reference, so only the newest thread is aborted by Stop.
                 logWriterThread.Start();
@@ -352,10 +355,10 @@ namespace LogHelper
                             // rename the file afterward.
                             using (m_FileStream = new FileStream(Path.Combine(m_LogLocation, m_LogFileName), FileMode.Append))
                             {
-                                // The byte count passed is builder.Length, which counts
-                                // characters. ASCII encoding gives one byte per character, so the
-                                // two numbers match here; another encoding could differ.
-                                m_FileStream.Write(Encoding.ASCII.GetBytes(builder.ToString()), 0, builder.Length);
+                                // UTF-8 keeps non-ASCII text; the byte count is that of the
+                                // encoded bytes, not of the characters.
+                                byte[] bytes = Encoding.UTF8.GetBytes(builder.ToString());
+                                m_FileStream.Write(bytes, 0, bytes.Length);
                                 m_FileStream.Flush();
                             }
 
@@ -382,7 +385,7 @@ namespace LogHelper
                 }
                 catch
                 {
-                    throw;
+                    // A failed write or rotation must not end the process; the loop goes on.
                 }
             }
         }
@@ -404,13 +407,11 @@ namespace LogHelper
                         string existingLogPath = Path.Combine(m_LogLocation, m_LogBackupFileName);
                         if (File.Exists(existingLogPath))
                         {
-                            // The last 4 characters of the backup name are cut off on the
-                            // assumption of a 4-character extension such as ".txt", and a
+                            // The extension of the backup name is cut off and a
                             // second-resolution timestamp is added. "app_bak.txt" becomes
-                            // "Logs\app_bak_20240101120000.txt". A backup name shorter than 4
-                            // characters makes Substring throw.
+                            // "Logs\app_bak_20240101120000.txt".
                             string backupLogFilePath = Path.Combine(Path.Combine(m_LogLocation, m_BackUpLogsLocation),
-                                                       m_LogBackupFileName.Substring(0, m_LogBackupFileName.Length - 4)
+                                                       Path.GetFileNameWithoutExtension(m_LogBackupFileName)
                                                        + "_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".txt");
                             System.IO.File.Move(existingLogPath, backupLogFilePath);
                             // After the Move, existingLogPath no longer exists, and File.Delete
@@ -482,17 +483,18 @@ namespace LogHelper
                         builder.Append(logQueue.Dequeue());
                         builder.Append("\r\n");
                     }
-                }
 
-                //Check if pending log items exist then log it to a log file
-                using (m_FileStream = new FileStream(Path.Combine(m_LogLocation, m_LogFileName), FileMode.Append))
-                {
-                    m_FileStream.Write(Encoding.ASCII.GetBytes(builder.ToString()), 0, builder.Length);
-                    m_FileStream.Flush();
+                    //Check if pending log items exist then log it to a log file
+                    using (m_FileStream = new FileStream(Path.Combine(m_LogLocation, m_LogFileName), FileMode.Append))
+                    {
+                        byte[] bytes = Encoding.UTF8.GetBytes(builder.ToString());
+                        m_FileStream.Write(bytes, 0, bytes.Length);
+                        m_FileStream.Flush();
+                    }
+                    // The write and the size check stay inside the queue lock, which the writer
+                    // thread holds for its batches, so the two never touch the file at once.
+                    CheckLogFileSize();
                 }
-                // The size check here runs outside the queue lock, so it can overlap with a
-                // CheckLogFileSize call from the writer thread.
-                CheckLogFileSize();
             }
             catch
             {

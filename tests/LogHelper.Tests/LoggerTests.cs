@@ -13,7 +13,16 @@ public class LoggerTests : IDisposable
     void Start(long fileSize, int interval) =>
         Logger.Instance().Start(dir, "app.log", "app_bak.log", LogLevel.Info, fileSize, interval);
 
+    static Thread Writer => (Thread)typeof(Logger).GetField("logWriterThread", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
+
     public void Dispose() => Logger.Instance().Stop();
+
+    void WaitForLog(string text)
+    {
+        var deadline = DateTime.Now.AddSeconds(5);
+        while (!(File.Exists(Path.Combine(dir, "app.log")) && LogText.Contains(text)) && DateTime.Now < deadline)
+            Thread.Sleep(100);
+    }
 
     [Fact]
     public void Write_QueuesAndEchoesWhatPassesTheLevel_WithoutLineBreaks()
@@ -42,11 +51,39 @@ public class LoggerTests : IDisposable
     {
         Start(1 << 20, 500);
         Assert.True(Directory.Exists(Path.Combine(dir, "Logs")));
+        Assert.True(Writer.IsBackground);
         Logger.Instance().Write(LogLevel.Error, "File.cs", "Func", "by the writer");
-        var deadline = DateTime.Now.AddSeconds(5);
-        while (!(File.Exists(Path.Combine(dir, "app.log")) && LogText.Contains("by the writer")) && DateTime.Now < deadline)
-            Thread.Sleep(100);
+        WaitForLog("by the writer");
         Assert.Contains("by the writer", LogText);
+    }
+
+    [Fact]
+    public void WriterThread_GoesOnAfterAFailedWrite()
+    {
+        Start(1 << 20, 0);
+        Directory.CreateDirectory(Path.Combine(dir, "app.log"));
+        Logger.Instance().Write(LogLevel.Error, "File.cs", "Func", "not writable");
+        Thread.Sleep(1000);
+        Directory.Delete(Path.Combine(dir, "app.log"));
+        Logger.Instance().Write(LogLevel.Error, "File.cs", "Func", "written later");
+        WaitForLog("written later");
+        Assert.Contains("written later", LogText);
+    }
+
+    [Fact]
+    public void Flush_WhileTheWriterThreadWrites_KeepsEveryLine()
+    {
+        Start(1 << 20, 0);
+        var producer = new Thread(() =>
+        {
+            for (int i = 0; i < 3000; i++)
+                Logger.Instance().Write(LogLevel.Error, "File.cs", "Func", "line " + i);
+        });
+        producer.Start();
+        while (producer.IsAlive)
+            Logger.Instance().Flush();
+        Logger.Instance().Stop();
+        Assert.Equal(3000, File.ReadAllLines(Path.Combine(dir, "app.log")).Length);
     }
 
     [Fact]
@@ -54,7 +91,7 @@ public class LoggerTests : IDisposable
     {
         Start(1 << 20, 60000);
         Logger.Instance().Write(LogLevel.Critical, "File.cs", "Func", "pending");
-        var writer = (Thread)typeof(Logger).GetField("logWriterThread", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
+        var writer = Writer;
         Logger.Instance().Stop();
         Assert.Contains("pending", LogText);
         Assert.True(writer.Join(5000));
@@ -73,5 +110,21 @@ public class LoggerTests : IDisposable
         var moved = Assert.Single(Directory.GetFiles(Path.Combine(dir, "Logs")));
         Assert.Matches(@"app_bak_\d{14}\.txt$", moved);
         Assert.Equal("old backup", File.ReadAllText(moved));
+    }
+}
+
+public class LogQueueTests
+{
+    [Fact]
+    public void Dequeue_OnAnEmptyQueueThrowsAndLeavesTheQueueUnlocked()
+    {
+        var type = typeof(Logger).Assembly.GetType("LogHelper.LogQueue`1").MakeGenericType(typeof(string));
+        var queue = Activator.CreateInstance(type);
+        var error = Assert.Throws<TargetInvocationException>(() => type.GetMethod("Dequeue").Invoke(queue, null));
+        Assert.IsType<InvalidOperationException>(error.InnerException);
+
+        var enqueue = new Thread(() => type.GetMethod("Enqueue").Invoke(queue, new object[] { "next" }));
+        enqueue.Start();
+        Assert.True(enqueue.Join(2000));
     }
 }
