@@ -116,9 +116,13 @@ public class WebsiteToImage : IDisposable
                 System.Threading.Thread.Sleep(500);
             }
             while (!finished && browser.ReadyState != WebBrowserReadyState.Complete);
-            browser.Dispose();
         }
         catch (Exception) { }
+        finally
+        {
+            if (browser != null)
+                browser.Dispose();
+        }
     }
 
     private void WebBrowser_DocumentCompleted(object sender, WebBrowserDocumentCompletedEventArgs e)

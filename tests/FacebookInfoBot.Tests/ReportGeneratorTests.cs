@@ -51,14 +51,13 @@ public class ReportGeneratorTests
     }
 
     [Fact]
-    public void Start_LogsAFailureInsideAndStillReturnsTheFileName()
+    public void Start_LogsAFailureInsideAndPassesItOn_WritingNoReport()
     {
         ReportGenerator.ShowMessages = true;
 
-        var file = ReportGenerator.Start(caseData, null, new User { Name = "Ann" }, null, null);
+        Assert.Throws<NullReferenceException>(() => ReportGenerator.Start(caseData, null, new User { Name = "Ann" }, null, null));
 
-        Assert.StartsWith(Path.Combine(caseData.ResultsLocation, "Report_"), file);
-        Assert.False(File.Exists(file));
+        Assert.Empty(Directory.GetFiles(caseData.ResultsLocation, "Report_*"));
         Assert.Contains(logger.Lines, l => l.StartsWith("Report generation Failed, Exception : "));
     }
 }

@@ -97,9 +97,9 @@ namespace FacebookInfoBot.GUI
 
         private void SetBack(object sender, RoutedEventArgs e)
         {
-            if (tabControlMain.SelectedIndex == 0)
+            if (tabControlMain.SelectedIndex == 1)
             {
-                StartAuthorization(null, null);
+                tabControlMain.SelectedIndex = 0;
             }
         }
     }

@@ -31,9 +31,9 @@ namespace FacebookInfoBot.GUI
         {
             try
             {
-                // Both lists are rebuilt on every call, but currentIndex is not reset, so a
-                // shorter second list can leave it out of range; the catch then swallows the
-                // error.
+                // Both lists are rebuilt on every call, and the viewer starts again at the first
+                // image.
+                currentIndex = 0;
                 imagesPath = new List<string>();
                 _Images = new List<ImageSource>();
 
@@ -56,7 +56,8 @@ namespace FacebookInfoBot.GUI
                     {
                         btnHyperlink.Content = imagesPath[currentIndex];
                         image.Source = _Images[currentIndex];
-                        btnNext.IsEnabled = true;
+                        btnNext.IsEnabled = _Images.Count > 1;
+                        btnPrev.IsEnabled = false;
                     });
                 }
            

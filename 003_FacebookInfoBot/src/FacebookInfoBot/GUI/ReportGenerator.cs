@@ -295,10 +295,10 @@ namespace FacebookInfoBot.GUI
             }
             catch (Exception ex)
             {
-                // Failures are only written as debug output. The file name is still returned, even
-                // if no file was written.
-                AddDebug("Report generation Failed, Exception : " + ex.Message);
+                // The failure is logged and passed on to the caller, since no report was written.
+                AddLog("Report generation Failed, Exception : " + ex.Message);
                 AddDebug("Report generation Failed, Exception : " + ex.StackTrace);
+                throw;
             }
 
             return fileName;

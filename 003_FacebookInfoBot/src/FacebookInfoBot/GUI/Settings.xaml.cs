@@ -103,7 +103,7 @@ namespace FacebookInfoBot.GUI
                 }
                 else
                 {
-                    AutoUpdaterDotNET.AutoUpdater.Start("http://updates.example/FB.xml");
+                    AutoUpdaterDotNET.AutoUpdater.Start("https://updates.example/FB.xml");
                 }
             }
             catch (Exception)
@@ -117,7 +117,7 @@ namespace FacebookInfoBot.GUI
             try
             {
                 var v = Assembly.GetExecutingAssembly().GetName().Version;
-                var req = WebRequest.Create("http://updates.example/FB.xml");
+                var req = WebRequest.Create("https://updates.example/FB.xml");
                 req.CachePolicy = new HttpRequestCachePolicy(HttpRequestCacheLevel.NoCacheNoStore);
                 WebResponse resp = null;
                 try
@@ -133,7 +133,9 @@ namespace FacebookInfoBot.GUI
                 dynamic document = new XmlDocument();
                 if (stream != null)
                 {
-                    document.Load(stream);
+                    // Disposing the response once the manifest is read closes the stream and
+                    // frees the connection.
+                    using (resp) document.Load(stream);
                 }
                 else
                 {

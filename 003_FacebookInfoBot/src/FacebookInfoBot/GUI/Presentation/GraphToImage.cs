@@ -39,18 +39,23 @@ namespace FacebookInfoBot.GUI.Presentation
 
             bmp.Render(surface);
 
-            // FileMode.Create overwrites any file already at the path. If saving throws, the
-            // transform is never put back.
-            using (var f = new FileStream(path, FileMode.Create))
+            // FileMode.Create overwrites any file already at the path. The transform is put back
+            // even if saving throws.
+            try
             {
-                var enc = new PngBitmapEncoder
+                using (var f = new FileStream(path, FileMode.Create))
                 {
-                    Frames = { BitmapFrame.Create(bmp) }
-                };
-                enc.Save(f);
+                    var enc = new PngBitmapEncoder
+                    {
+                        Frames = { BitmapFrame.Create(bmp) }
+                    };
+                    enc.Save(f);
+                }
             }
-
-            surface.LayoutTransform = transform;
+            finally
+            {
+                surface.LayoutTransform = transform;
+            }
         }
 
         static GraphToImage()

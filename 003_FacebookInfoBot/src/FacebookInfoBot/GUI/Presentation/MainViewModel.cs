@@ -208,7 +208,6 @@ namespace FacebookInfoBot.GUI.Presentation
             layoutAlgorithmTypes.Add("KK");
             layoutAlgorithmTypes.Add("LinLog");
             layoutAlgorithmTypes.Add("Tree");
-            layoutAlgorithmTypes.Add("EfficientSugiyama");
 
             NotifyPropertyChanged("LayoutAlgorithmTypes");
         }
@@ -317,7 +316,7 @@ namespace FacebookInfoBot.GUI.Presentation
                 {
                     v.ShowJobTitle = value;
                 }
-                NotifyPropertyChanged("ShowHeadline");
+                NotifyPropertyChanged("ShowJobTitle");
             }
         }
 
