@@ -28,14 +28,18 @@ public static class ActivationServer
         var listener = new HttpListener();
         listener.Prefixes.Add("http://127.0.0.1:" + port + "/AKPS/");
         listener.Start();
-        new Thread(() =>
+        AsyncCallback next = null;
+        next = result =>
         {
-            while (listener.IsListening)
+            try
             {
-                try { Answer(listener.GetContext(), rsa); }
-                catch (Exception) { }
+                var context = listener.EndGetContext(result);
+                listener.BeginGetContext(next, null);
+                Answer(context, rsa);
             }
-        }) { IsBackground = true }.Start();
+            catch (Exception) { }
+        };
+        listener.BeginGetContext(next, null);
         return listener;
     }
 

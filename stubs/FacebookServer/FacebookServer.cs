@@ -28,14 +28,18 @@ public static class FacebookServer
         var listener = new HttpListener();
         listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
         listener.Start();
-        new Thread(() =>
+        AsyncCallback next = null;
+        next = result =>
         {
-            while (listener.IsListening)
+            try
             {
-                try { Answer(listener.GetContext(), data, files, token); }
-                catch (Exception) { }
+                var context = listener.EndGetContext(result);
+                listener.BeginGetContext(next, null);
+                Answer(context, data, files, token);
             }
-        }) { IsBackground = true }.Start();
+            catch (Exception) { }
+        };
+        listener.BeginGetContext(next, null);
         return listener;
     }
 
