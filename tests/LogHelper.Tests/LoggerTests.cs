@@ -15,7 +15,12 @@ public class LoggerTests : IDisposable
 
     static Thread Writer => (Thread)typeof(Logger).GetField("logWriterThread", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
 
-    public void Dispose() => Logger.Instance().Stop();
+    public void Dispose()
+    {
+        var writer = Writer;
+        Logger.Instance().Stop();
+        writer?.Join(5000);
+    }
 
     void WaitForLog(string text)
     {
