@@ -106,6 +106,7 @@ public class LoggerTests : IDisposable
     public void Flush_PastTheSizeRotatesTheLogAndMovesTheOldBackupIntoLogs()
     {
         Start(10, 60000);
+        SpinWait.SpinUntil(() => (Writer.ThreadState & ThreadState.WaitSleepJoin) != 0, 5000);
         File.WriteAllText(Path.Combine(dir, "app_bak.log"), "old backup");
         Logger.Instance().Write(LogLevel.Error, "File.cs", "Func", "rotated");
         Logger.Instance().Flush();
