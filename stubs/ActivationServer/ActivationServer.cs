@@ -25,22 +25,7 @@ public static class ActivationServer
     {
         var rsa = new RSACryptoServiceProvider();
         rsa.FromXmlString(File.ReadAllText(Path.Combine(Path.GetDirectoryName(typeof(ActivationServer).Assembly.Location), "PrivateKey.xml")));
-        var listener = new HttpListener();
-        listener.Prefixes.Add("http://127.0.0.1:" + port + "/AKPS/");
-        listener.Start();
-        AsyncCallback next = null;
-        next = result =>
-        {
-            try
-            {
-                var context = listener.EndGetContext(result);
-                listener.BeginGetContext(next, null);
-                Answer(context, rsa);
-            }
-            catch (Exception) { }
-        };
-        listener.BeginGetContext(next, null);
-        return listener;
+        return StandInListener.Start("http://127.0.0.1:" + port + "/AKPS/", context => Answer(context, rsa));
     }
 
     static void Answer(HttpListenerContext context, RSACryptoServiceProvider rsa)

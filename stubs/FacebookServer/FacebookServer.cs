@@ -25,22 +25,7 @@ public static class FacebookServer
         var data = JObject.Parse(File.ReadAllText(dataFile));
         var files = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(dataFile)), "files");
         var token = Guid.NewGuid().ToString("N");
-        var listener = new HttpListener();
-        listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-        listener.Start();
-        AsyncCallback next = null;
-        next = result =>
-        {
-            try
-            {
-                var context = listener.EndGetContext(result);
-                listener.BeginGetContext(next, null);
-                Answer(context, data, files, token);
-            }
-            catch (Exception) { }
-        };
-        listener.BeginGetContext(next, null);
-        return listener;
+        return StandInListener.Start("http://127.0.0.1:" + port + "/", context => Answer(context, data, files, token));
     }
 
     static void Answer(HttpListenerContext context, JObject data, string files, string token)
