@@ -1,6 +1,6 @@
 Imports ActivationHandler.HttpDataTransfer
 Imports System.Text
-Imports ActivationHandler.LogHelper
+Imports LogHelper
 
 Public Class RequestGenerator
 
