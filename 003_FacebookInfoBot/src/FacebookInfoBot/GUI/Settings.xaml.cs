@@ -46,9 +46,8 @@ namespace FacebookInfoBot.GUI
             Timeouts.Add(3);
             Timeouts.Add(4);
             Timeouts.Add(5);
-            var t = Timeouts[0];
-            Timeout = t;
-            Global.Timeout = t;
+            Timeout = Timeouts[0];
+            Global.Timeout = Timeout;
         }
 
         public Settings(Action callback)
@@ -130,7 +129,7 @@ namespace FacebookInfoBot.GUI
                 }
 
                 var stream = resp.GetResponseStream();
-                dynamic document = new XmlDocument();
+                var document = new XmlDocument();
                 if (stream != null)
                 {
                     // Disposing the response once the manifest is read closes the stream and
@@ -142,7 +141,7 @@ namespace FacebookInfoBot.GUI
                     return false;
                 }
 
-                var matching = ((XmlNodeList)document.SelectNodes("item"));
+                var matching = document.SelectNodes("item");
                 if (matching != null)
                 {
                     foreach (XmlNode node in matching)
@@ -150,9 +149,7 @@ namespace FacebookInfoBot.GUI
                         var rversion = node.SelectSingleNode("version");
                         if (rversion != null)
                         {
-                            string t = rversion.InnerText;
-                            dynamic V = new Version(t);
-                            if (V.ToString() == v.Major + "." + v.Minor + "." + v.Build)
+                            if (new Version(rversion.InnerText).ToString() == v.Major + "." + v.Minor + "." + v.Build)
                                 return true;
                         }
                     }
