@@ -174,8 +174,7 @@ public class WebsiteToImage : IDisposable
                     {
                         System.Threading.Thread.Sleep(100);
                         Application.DoEvents();
-                        int lp = lastPos;
-                        if (lp != new Rectangle(0, 0, web.Document.Body.ScrollRectangle.Width, web.Document.Body.ScrollRectangle.Height).Height)
+                        if (lastPos != web.Document.Body.ScrollRectangle.Height)
                             break;
                     }
                     do { Application.DoEvents(); System.Threading.Thread.Sleep(100); }

@@ -28,13 +28,12 @@ namespace FacebookInfoBot.GUI.Convertor
                 var row = value as DataRowView;
                 if (row != null && row.DataView.Table.Columns.Contains("Type"))
                 {
-                    row["Type"].GetType();
                     // The direct cast throws InvalidCastException when the cell holds DBNull or a
                     // non-string, so the column must hold text.
-                    var temp = (string)row["Type"];
+                    var type = (string)row["Type"];
                     // The match is exact and case-sensitive; any value other than "Send" or
                     // "Receive" yields null and no image is shown.
-                    if (temp == "Send")
+                    if (type == "Send")
                     {
                         // Pack URIs resolve against resources built into the application assembly,
                         // so the image must be compiled in as a Resource.
@@ -42,7 +41,7 @@ namespace FacebookInfoBot.GUI.Convertor
                         var image = new BitmapImage(uri);
                         return image;
                     }
-                    else if (temp == "Receive")
+                    else if (type == "Receive")
                     {
                         var uri = new Uri("pack://application:,,,/Resources/Receive.jpg");
                         var image = new BitmapImage(uri);

@@ -30,12 +30,10 @@ namespace FacebookInfoBot.GUI.Presentation
             surface.Measure(size);
             surface.Arrange(new System.Windows.Rect(size));
 
-            var pf = PixelFormats.Pbgra32;
-
             // One pixel is added to each side so the fractional part of the size is not cut off;
             // for example, 300.6 by 200.2 becomes 301 by 201.
             var bmp = new RenderTargetBitmap(
-              1 + (int)size.Width, 1 + (int)size.Height, DPI, DPI, pf);
+              1 + (int)size.Width, 1 + (int)size.Height, DPI, DPI, PixelFormats.Pbgra32);
 
             bmp.Render(surface);
 
