@@ -84,9 +84,7 @@ namespace LogHelper
         /// <returns>Archive data of type generic</returns>
         public T Dequeue()
         {
-            // The value is held as object and cast back to T. For a value-type T this boxes and
-            // unboxes it; for string it is a reference conversion.
-            object returnValue = null;
+            T returnValue;
             Monitor.Enter(m_LogQueue);
             // Queue<T>.Dequeue throws InvalidOperationException on an empty queue; the finally
             // still releases the inner lock.
@@ -99,7 +97,7 @@ namespace LogHelper
                 Monitor.Exit(m_LogQueue);
             }
 
-            return (T)returnValue;
+            return returnValue;
         }
 
         /// <summary>
