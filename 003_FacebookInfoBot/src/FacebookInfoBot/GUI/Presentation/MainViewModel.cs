@@ -84,7 +84,7 @@ namespace FacebookInfoBot.GUI.Presentation
             // and the bindings are told to re-read it.
             timer = new DispatcherTimer();
             timer.Interval = TimeSpan.FromSeconds(1);
-            timer.Tick += timer1_Tick;
+            timer.Tick += timer_Tick;
             timer.Start();
 
             main = new TwitterVertex()
@@ -110,7 +110,7 @@ namespace FacebookInfoBot.GUI.Presentation
             ShowJobTitle = true;
         }
         
-        private void timer1_Tick(object sender, EventArgs e)
+        private void timer_Tick(object sender, EventArgs e)
         {
             NotifyPropertyChanged("IsConnectedToInternet");
             NotifyPropertyChanged("ShowInternetConnectivity");
