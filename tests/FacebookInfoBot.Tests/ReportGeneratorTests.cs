@@ -10,7 +10,7 @@ using Xunit;
 
 public class ReportGeneratorTests
 {
-    readonly TestLogger logger = new TestLogger();
+    readonly List<string> lines = new List<string>();
     readonly CaseData caseData = new CaseData
     {
         ResultsLocation = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Report_" + Guid.NewGuid().ToString("N"))).FullName,
@@ -19,6 +19,9 @@ public class ReportGeneratorTests
 
     public ReportGeneratorTests()
     {
+        var logger = new EventBasedLogger();
+        logger.Log += lines.Add;
+        logger.Debug += lines.Add;
         ReportGenerator.Logger = logger;
         ReportGenerator.FileType = ReportGenerator.OutputType.HTML;
         ReportGenerator.Version = "1.0.0";
@@ -47,7 +50,7 @@ public class ReportGeneratorTests
         var notAvailable = Path.Combine(caseData.ResultsLocation, "NotAvailable.jpg");
         Assert.True(File.Exists(notAvailable));
         Assert.Contains("<img src=\"" + notAvailable + "\"", html);
-        Assert.Contains("Report generation completed, File : " + file, logger.Lines);
+        Assert.Contains("Report generation completed, File : " + file, lines);
     }
 
     [Fact]
@@ -58,6 +61,6 @@ public class ReportGeneratorTests
         Assert.Throws<NullReferenceException>(() => ReportGenerator.Start(caseData, null, new User { Name = "Ann" }, null, null));
 
         Assert.Empty(Directory.GetFiles(caseData.ResultsLocation, "Report_*"));
-        Assert.Contains(logger.Lines, l => l.StartsWith("Report generation Failed, Exception : "));
+        Assert.Contains(lines, l => l.StartsWith("Report generation Failed, Exception : "));
     }
 }
